@@ -435,6 +435,7 @@ Partial Class FrmMT1215b
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(1013, 706)
+        Me.KeyPreview = True
         Me.Controls.Add(Me.CntFP)
         Me.Controls.Add(Me.lbl処理区分)
         Me.Controls.Add(Me.btn自動)
