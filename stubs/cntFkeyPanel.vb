@@ -32,13 +32,7 @@ Namespace cntFkeyPanel
         Public Sub New()
             SetStyle(ControlStyles.Selectable, False)
             TabStop = False
-            Dim fnt As Font
-            Try
-                fnt = New Font(New FontFamily("IPAGothic"), 11.0!)
-            Catch ex As ArgumentException
-                fnt = New Font(FontFamily.GenericSansSerif, 11.0!)
-            End Try
-            Font = fnt
+            Font = New Font("IPAGothic", 11.0!)
             mlblMsg.TextAlign = ContentAlignment.MiddleLeft
             mlblMsg.ForeColor = Color.DarkBlue
             mlblMsg.BorderStyle = BorderStyle.Fixed3D

@@ -15,16 +15,10 @@ Namespace cntHaedPanel
         Public Sub New()
             SetStyle(ControlStyles.Selectable, False)
             TabStop = False
-            Dim ff As FontFamily
-            Try
-                ff = New FontFamily("IPAGothic")
-            Catch ex As ArgumentException
-                ff = FontFamily.GenericSansSerif
-            End Try
-            mlblTitle.Font = New Font(ff, 16.0!, FontStyle.Bold)
-            mlblCompany.Font = New Font(ff, 13.0!)
-            mlblVer.Font = New Font(ff, 10.0!)
-            mlblLower.Font = New Font(ff, 12.0!)
+            mlblTitle.Font = New Font("IPAGothic", 16.0!, FontStyle.Bold)
+            mlblCompany.Font = New Font("IPAGothic", 13.0!)
+            mlblVer.Font = New Font("IPAGothic", 10.0!)
+            mlblLower.Font = New Font("IPAGothic", 12.0!)
             mlblTitle.TextAlign = ContentAlignment.MiddleLeft
             mlblCompany.TextAlign = ContentAlignment.MiddleCenter
             mlblVer.TextAlign = ContentAlignment.MiddleRight

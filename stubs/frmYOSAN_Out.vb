@@ -117,7 +117,7 @@ Namespace frmYOSAN_Out
                     cmd.Parameters.AddWithValue("from2", mlngInCond2_From)
                     cmd.Parameters.AddWithValue("to2", mlngInCond2_To)
                 End If
-                If lblCond3.Visible Then
+                If mlngInCond3_From <> 0 OrElse mlngInCond3_To <> 0 Then
                     strSQL &= " AND YMD BETWEEN @from3 AND @to3"
                     cmd.Parameters.AddWithValue("from3", mlngInCond3_From)
                     cmd.Parameters.AddWithValue("to3", mlngInCond3_To)
