@@ -44,6 +44,8 @@ Public Class DialogTests
                                                     fncButton(d, "閉じる").PerformClick()
                                                     Return True
                                                 End Function)
+            subLoad(frm, 1, 1, "202405")
+            subKey(frm, 3)
             fncModal(Sub() subKey(frm, 11), dlg:=Function(d As Form)
                                                      intRows = d.Controls.OfType(Of DataGridView)().First().RowCount
                                                      fncButton(d, "閉じる").PerformClick()
@@ -52,7 +54,7 @@ Public Class DialogTests
         End Using
         Assert.Single(strFiles)
         Assert.Contains("1300000", IO.File.ReadAllText(strFiles(0)))
-        Assert.True(intRows > 0)
+        Assert.Equal(6, intRows)
     End Sub
 
     <Fact>
