@@ -5,6 +5,7 @@ Public Class DialogTests
         sub初期設定()
         subClear3()
         Dim decDay0 As Object = Nothing
+        Dim strMonth As String = ""
         Using frm As mFrmMT1215 = fncStart()
             Dim grd = fncGrid(frm)
             subLoad(frm, 3, 1, "202404")
@@ -12,11 +13,14 @@ Public Class DialogTests
                                                                    fncCtl(Of TextBox)(b, "txtURIAGE_Month").Text = "300,000"
                                                                    fncCtl(Of TextBox)(b, "txtSIIRE_Month").Text = "200000"
                                                                    fncCtl(Of Button)(b, "btn自動").PerformClick()
+                                                                   subCell(fncGrid(b), 1, "URIAGE", 20000)
+                                                                   strMonth = fncCtl(Of TextBox)(b, "txtURIAGE_Month").Text
                                                                    fncModal(Sub() subKey(b, 12), {"Yes"})
                                                                    subKey(b, 1)
                                                                    Return True
                                                                End Function)
-            Assert.Equal(300000D, grd(0, "URIAGE").Value)
+            Assert.Equal("310,000", strMonth)
+            Assert.Equal(310000D, grd(0, "URIAGE").Value)
             Assert.Equal(200000D, grd(0, "SIIRE").Value)
             fncModal(Sub() subClick(grd, 0, "HIWARI"), dlg:=Function(b As Form)
                                                                    decDay0 = fncGrid(b)(0, "SIIRE").Value

@@ -71,7 +71,7 @@ Friend Module Harness
     Friend Sub subCell(ByVal grd As GrapeCity.Win.ElTabelle.MultiRowSheet, ByVal intRow As Integer, ByVal strKey As String, ByVal objValue As Object)
         grd.CurrentCell = grd.Rows(intRow).Cells(strKey)
         grd.Item(intRow, strKey).Value = objValue
-        grd.CurrentCell = grd.Rows(intRow).Cells("CD")
+        grd.CurrentCell = grd.Rows(intRow).Cells(0)
         subPump(50)
     End Sub
 
