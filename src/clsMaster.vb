@@ -36,6 +36,20 @@ Friend Module modMaster
     End Function
 
     ''' <summary>
+    ''' The same codes as list entries made by fncEntry; intMax becomes the last index (−1 with none).
+    ''' </summary>
+    Friend Function fncCD_List(Of T)(ByVal strTable As String, ByVal intKAISYA As Integer, ByVal lngFrom As Long, ByVal lngTo As Long,
+                                     ByRef intMax As Integer, ByVal fncEntry As Func(Of DataRow, T)) As T()
+        Dim dtb As DataTable = fncCD_Select(strTable, intKAISYA, lngFrom, lngTo)
+        intMax = dtb.Rows.Count - 1
+        Dim udtList(intMax) As T
+        For i As Integer = 0 To intMax
+            udtList(i) = fncEntry(dtb.Rows(i))
+        Next
+        Return udtList
+    End Function
+
+    ''' <summary>
     ''' Fills dtb's CD and NM columns with all the company's codes and names.
     ''' </summary>
     Friend Function fncDataTable_Get(ByVal strTable As String, ByVal intKAISYA As Integer, ByVal dtb As DataTable) As Boolean
@@ -77,13 +91,8 @@ Public Class clsTANTO
 
     ''' <summary>intMax becomes the last index (−1 with none).</summary>
     Public Function fncTANTO_Select(ByRef intMax As Integer) As Boolean
-        Dim dtb As DataTable = fncCD_Select("TANTO", mintKAISYA, mlngCD_from, mlngCD_to)
-        intMax = dtb.Rows.Count - 1
-        ReDim mudtTANTO(intMax)
-        For i As Integer = 0 To intMax
-            mudtTANTO(i).mlngCD = dtb.Rows(i)("CD")
-            mudtTANTO(i).mstrNM = dtb.Rows(i)("NM")
-        Next
+        mudtTANTO = fncCD_List("TANTO", mintKAISYA, mlngCD_from, mlngCD_to, intMax,
+                               Function(row) New udtTANTO With {.mlngCD = row("CD"), .mstrNM = row("NM")})
         Return intMax >= 0
     End Function
 
@@ -131,13 +140,8 @@ Public Class clsBUMON
 
     ''' <summary>intMax becomes the last index (−1 with none).</summary>
     Public Function fncBUMON_Select(ByRef intMax As Integer) As Boolean
-        Dim dtb As DataTable = fncCD_Select("BUMON", mintKaisya, mintCD_from, mintCD_to)
-        intMax = dtb.Rows.Count - 1
-        ReDim mudtBUMON(intMax)
-        For i As Integer = 0 To intMax
-            mudtBUMON(i).mintCD = dtb.Rows(i)("CD")
-            mudtBUMON(i).mstrNM = dtb.Rows(i)("NM")
-        Next
+        mudtBUMON = fncCD_List("BUMON", mintKaisya, mintCD_from, mintCD_to, intMax,
+                               Function(row) New udtBUMON With {.mintCD = row("CD"), .mstrNM = row("NM")})
         Return intMax >= 0
     End Function
 
@@ -164,13 +168,8 @@ Public Class clsSIIRE
 
     ''' <summary>intMax becomes the last index (−1 with none).</summary>
     Public Function fncSIIRE_Select(ByRef intMax As Integer) As Boolean
-        Dim dtb As DataTable = fncCD_Select("SIIRE", mintKAISYA, mintCD_from, mintCD_to)
-        intMax = dtb.Rows.Count - 1
-        ReDim mudtSIIRE(intMax)
-        For i As Integer = 0 To intMax
-            mudtSIIRE(i).mintCD = dtb.Rows(i)("CD")
-            mudtSIIRE(i).mstrNM = dtb.Rows(i)("NM")
-        Next
+        mudtSIIRE = fncCD_List("SIIRE", mintKAISYA, mintCD_from, mintCD_to, intMax,
+                               Function(row) New udtSIIRE With {.mintCD = row("CD"), .mstrNM = row("NM")})
         Return intMax >= 0
     End Function
 
