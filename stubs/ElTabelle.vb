@@ -351,6 +351,18 @@ Namespace GrapeCity.Win.ElTabelle
             End Try
         End Function
 
+        ' F1-F24 は編集中もフォームの KeyDown（KeyPreview）に届ける（Mono の編集ボックスは矢印以外のキーを取る）。
+        ' 先にセルを離れるときと同じく入力を確定して LeaveCell を出し、編集を終える。セルは移らない
+        Protected Overrides Function ProcessKeyPreview(ByRef m As Message) As Boolean
+            Const WM_KEYDOWN As Integer = &H100
+            Dim key As Keys = CType(m.WParam.ToInt32(), Keys) And Keys.KeyCode
+            If m.Msg = WM_KEYDOWN AndAlso key >= Keys.F1 AndAlso key <= Keys.F24 AndAlso IsCurrentCellInEditMode Then
+                fncLeaveCell()
+                EndEdit()
+            End If
+            Return MyBase.ProcessKeyPreview(m)
+        End Function
+
         Protected Overrides Function ProcessDialogKey(keyData As Keys) As Boolean
             If mShortcuts.Keys一覧.ContainsKey(keyData) Then Return fncNextCell()
             Return MyBase.ProcessDialogKey(keyData)
@@ -358,7 +370,11 @@ Namespace GrapeCity.Win.ElTabelle
 
         Protected Overrides Function ProcessDataGridViewKey(e As KeyEventArgs) As Boolean
             If mShortcuts.Keys一覧.ContainsKey(e.KeyData) Then Return fncNextCell()
-            Return MyBase.ProcessDataGridViewKey(e)
+            ' Mono の Esc は編集を取り消してもフォーカスを外した編集ボックスに残し、そこからはキーがフォームに届かない
+            Dim bln編集中 As Boolean = IsCurrentCellInEditMode
+            Dim blnRet As Boolean = MyBase.ProcessDataGridViewKey(e)
+            If e.KeyCode = Keys.Escape AndAlso bln編集中 Then Focus()
+            Return blnRet
         End Function
 
         ' 次のセルへ（行の最後なら次の行の先頭へ）
