@@ -669,7 +669,7 @@ Public Class FrmMT1215b
 
         ' Bounds 0 to gintMAXDATE give gintMAXDATE + 1 slots; only the first gintMAXDATE get dates
         ' below.
-        ReDim Preserve gobjYOSAN.mudtHIWARI(gintMAXDATE)
+        ReDim gobjYOSAN.mudtHIWARI(gintMAXDATE)
 
         Date_F = CDate(Format(gintDate_F, "0000/00/00"))
         Date_T = CDate(Format(gintDate_T, "0000/00/00"))

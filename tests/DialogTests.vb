@@ -6,10 +6,20 @@ Public Class DialogTests
         subClear3()
         Dim decDay0 As Object = Nothing
         Dim strMonth As String = ""
+        Dim intDays As Integer
         Using frm As mFrmMT1215 = fncStart()
             Dim grd = fncGrid(frm)
+            ' A 31-day month first: its last day must not stay in the next, shorter month
+            subLoad(frm, 3, 1, "202403")
+            fncModal(Sub() subClick(grd, 0, "HIWARI"), dlg:=Function(b As Form)
+                                                                   subKey(b, 3)
+                                                                   subKey(b, 1)
+                                                                   Return True
+                                                               End Function)
+            subKey(frm, 3)
             subLoad(frm, 3, 1, "202404")
             fncModal(Sub() subClick(grd, 0, "HIWARI"), dlg:=Function(b As Form)
+                                                                   intDays = fncGrid(b).RowCount
                                                                    fncCtl(Of TextBox)(b, "txtURIAGE_Month").Text = "300,000"
                                                                    fncCtl(Of TextBox)(b, "txtSIIRE_Month").Text = "200000"
                                                                    fncCtl(Of Button)(b, "btn自動").PerformClick()
@@ -19,6 +29,7 @@ Public Class DialogTests
                                                                    subKey(b, 1)
                                                                    Return True
                                                                End Function)
+            Assert.Equal(30, intDays)
             Assert.Equal("310,000", strMonth)
             Assert.Equal(310000D, grd(0, "URIAGE").Value)
             Assert.Equal(200000D, grd(0, "SIIRE").Value)
