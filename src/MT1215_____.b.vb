@@ -408,6 +408,7 @@ Public Class FrmMT1215b
 
         ElseIf e = 3 Then 'F3
             sub画面初期化()
+            mintTENPO = gintTENPO
 
 
             mrsYOSAN_DAY.Visible = False

@@ -32,7 +32,7 @@ Public Class clsMySystem
                        " NVL(A.TENPO,0)                   TENPO," & _
                        " NVL(A.BUMON,0)                   BUMON," & _
                        "  - NVL(SUM(DECODE(A.KUBN, 1,NVL(A.KOSU,0),0)),0) " & _
-                       "   NVL(SUM(DECODE(A.KUBN, 2,NVL(A.KOSU,0),0)),0)      AS ZAIKOSU," & _
+                       "  + NVL(SUM(DECODE(A.KUBN, 2,NVL(A.KOSU,0),0)),0)     AS ZAIKOSU," & _
                        "    0                                                 AS ZAIDATE" & _
                        " FROM   URTZM  A " & _
                        "  WHERE  A.S_DATE  >  F_SDATE(:ZS-DATE,A.TENPO,A.JAN)" & _
@@ -106,6 +106,9 @@ Public Class clsMySystem
                            "   AND  A.SIIRE   >=  :S-SIIRE" & _
                            "   AND  A.SIIRE   <=  :E-SIIRE" & _
                            "   AND  A.ATEN     =   B.TENPO(+)" & _
+                           "   AND  A.JAN      =   B.JAN(+)" & _
+                           "   AND  A.ATEN     =   C.TENPO(+)" & _
+                           "   AND  A.ABUMON   =   C.CD(+)" & _
                            "   AND  A.MKUBN    IN  (0,2)" & _
                            " GROUP BY A.ATEN,A.ABUMON"
     End Function
@@ -118,7 +121,7 @@ Public Class clsMySystem
                        " NVL(A.BUMON,0)     AS BUMON," & _
                        " NVL(SUM(NVL(A.TAKOSU,0)),0)   AS ZAIKOSU," & _
                        " 0                             AS ZAIDATE" & _
-                       "  FROM   ZAITZ  " & _
+                       "  FROM   ZAITZ  A " & _
                        " WHERE  A.S_DATE  =  F_SDATE(:ZS-DATE,A.TENPO,A.JAN)" & _
                        " AND  A.TENPO    =  :S-TENPO" & _
                        " AND  A.BUMON   >=  :S-BUMON" & _

@@ -274,8 +274,9 @@ Public Class mFrmMT1215
 
         subTANTO_Get(False)
         CntHP.mcntHP_NAME(8) = glngIni担当者
-        ' Startup does not go on until the header holds a staff code above 0.
-        Do Until CLng(CntHP.mcntHP_NAME(8)) > 0
+        ' Startup does not go on until the header holds a staff code above 0, or the code is
+        ' found missing.
+        Do Until CLng(CntHP.mcntHP_NAME(8)) > 0 Or mblnERR_On
             subTANTO_Get(False)
         Loop
         CntHP.mcntHP_Disp()
@@ -664,7 +665,7 @@ Public Class mFrmMT1215
                     lbl処理区分.Text = gstrフリー処理
                 Case 1 '新規
                     .BackColor = gcolB新規
-                    lbl処理区分.ForeColor = gcolF変更
+                    lbl処理区分.ForeColor = gcolF新規
                     lbl処理区分.Text = gstr新規処理
                 Case 2 '変更
                     .BackColor = gcolB変更
@@ -1204,6 +1205,7 @@ Public Class mFrmMT1215
             mblnERR_On = False
             txtTENPO.Enabled = False
             txtNM.Enabled = False
+            cmbKUBN.Enabled = False
             txtYYYYMM.Enabled = False
 
             subFkey_Function()
@@ -1531,6 +1533,7 @@ Public Class mFrmMT1215
 
 
         End Select
+        frm月比.Dispose()
 
     End Sub
 
@@ -1587,8 +1590,8 @@ Public Class mFrmMT1215
 
 
             With CntFP
-                .mcntFPintPbar(0) = intI
-                .mcntFPintPbar(1) = 0
+                .mcntFPintPbar(0) = gintMAXCD + 1
+                .mcntFPintPbar(1) = intI
                 .cntsubFP_Disp(6)
                 .Refresh()
             End With
@@ -2400,6 +2403,9 @@ Public Class mFrmMT1215
 
 
             .gintDataTableNo = 2
+            gPara基本 = .gPara基本
+            gPara明細 = .gPara明細
+            gPara取得 = .gPara取得
             gPara基本(1).blnWhereFlag = True      '   日付範囲
             gPara基本(1).lngFrom = gintLastDate_F
             gPara基本(1).lngTo = gintLastDate_T
@@ -2581,6 +2587,9 @@ Public Class mFrmMT1215
 
 
             .gintDataTableNo = 2
+            gPara基本 = .gPara基本
+            gPara明細 = .gPara明細
+            gPara取得 = .gPara取得
 
             gPara基本(1).blnWhereFlag = True      '   日付範囲
             gPara基本(1).lngFrom = gintLastDate_F
@@ -2845,8 +2854,7 @@ Public Class mFrmMT1215
         If bln = True Then
 
         Else
-            ' Reached only when a pre-check refused. The three write functions return True once
-            ' their transaction call comes back.
+            ' Reached when a pre-check refused or the write was rolled back.
             MsgBox("予算年月 : " & Format(gintYYYYMM, "####/##") & " の登録(削除)に失敗しました。")
         End If
 
@@ -2966,10 +2974,7 @@ Public Class mFrmMT1215
             .mintTNMTNO = gintIni端末
         End With
 
-        gobjYOSAN.fncYOSANCreateTransa(1, "")
-
-
-        Return True
+        Return gobjYOSAN.fncYOSANCreateTransa(1, "")
     End Function
 #End Region
 
@@ -2987,9 +2992,7 @@ Public Class mFrmMT1215
         End With
 
         gobjYOSAN.mintDate_F = gintDate_F
-        gobjYOSAN.fncYOSANCreateTransa(2, "")
-
-        Return True
+        Return gobjYOSAN.fncYOSANCreateTransa(2, "")
     End Function
 #End Region
 
@@ -3002,9 +3005,7 @@ Public Class mFrmMT1215
             .mintTENPO = gintTENPO
             .mintYYYYMM = gintYYYYMM
         End With
-        gobjYOSAN.fncYOSANCreateTransa(3, "")
-
-        Return True
+        Return gobjYOSAN.fncYOSANCreateTransa(3, "")
 
     End Function
 #End Region

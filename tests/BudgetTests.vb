@@ -18,9 +18,18 @@ Public Class BudgetTests
             Dim grd = fncGrid(frm)
             subLoad(frm, 1, 1, "202404")
             Assert.Equal("新規処理", fncCtl(Of Label)(frm, "lbl処理区分").Text)
+            Assert.False(fncCtl(Of ComboBox)(frm, "cmbKUBN").Enabled)
             Assert.Equal(0D, grd(1, "URIAGE").Value)
             Assert.Equal(1500000D, grd(1, "URIAGE_ZEN").Value)
         End Using
+        ' Supplier 1 and staff 1001 bought 1,000,000 + 310,000 in 2023/05; the purchase query asks for purchases alone
+        For intKUBN As Integer = 2 To 3
+            Using frm As mFrmMT1215 = fncStart()
+                subLoad(frm, 1, intKUBN, "202405")
+                Assert.Equal(1310000D, fncGrid(frm)(0, "SIIRE_ZEN").Value)
+                Assert.False(gDBTable2.Columns.Contains("URIALL_URKEI"))
+            End Using
+        Next
     End Sub
 
     <Fact>
@@ -52,6 +61,17 @@ Public Class BudgetTests
         End Using
         Dim strLog As String = IO.File.ReadAllText(IO.Path.Combine(gstrAPL_PATH, "LOG", "MT1215_" & Format(Now, "yyyyMMdd") & ".log"))
         Assert.Contains("予算:2024/04 を予算マスターに新規登録しました。 担当者:1001", strLog)
+        subClear3()
+        ' No type chosen: the rows' blank codes clash on the key, and the rolled-back write is reported
+        Using frm As mFrmMT1215 = fncStart()
+            subLoad(frm, 3, 1, "202404")
+            subKey(frm, 3)
+            subInput(frm, "txtTENPO", "3")
+            subInput(frm, "txtYYYYMM", "202404")
+            Dim lstMsg = fncModal(Sub() subKey(frm, 12), {"Yes"})
+            Assert.Equal("予算年月 : 2024/04 の登録(削除)に失敗しました。", lstMsg.Last())
+        End Using
+        Assert.Equal(0L, fncSQL("SELECT COUNT(*) FROM YOSAN WHERE TENPO = 3"))
         subClear3()
     End Sub
 

@@ -6,9 +6,11 @@ Public Class StartTests
             Assert.Equal("山田 太郎", fncCtl(Of cntHaedPanel.cntHeadPanel)(frm, "CntHP").mcntHP_NAME(9))
             Assert.Equal("店舗:", fncCtl(Of Label)(frm, "lblTENPO").Text)
         End Using
-        Using frm As mFrmMT1215 = fncStart(9999)
-            Assert.Equal("担当者未登録", fncCtl(Of cntHaedPanel.cntHeadPanel)(frm, "CntHP").mcntHP_NAME(9))
-        End Using
+        For Each lngTanto As Long In {9999, 0}
+            Using frm As mFrmMT1215 = fncStart(lngTanto)
+                Assert.Equal("担当者未登録", fncCtl(Of cntHaedPanel.cntHeadPanel)(frm, "CntHP").mcntHP_NAME(9))
+            End Using
+        Next
     End Sub
 
     <Fact>
