@@ -44,7 +44,7 @@
         Me.Controls.Add(Me.CntHP)
         Me.Controls.Add(Me.CntFP)
         Me.KeyPreview = True
-        Me.Name = "FrmMT1207_設定"
+        Me.Name = "FrmMT1215_設定"
         Me.SizeGripStyle = System.Windows.Forms.SizeGripStyle.Hide
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "Frm設定"
