@@ -219,7 +219,7 @@ Public Class FrmMT1215b
         mrsYOSAN_DAY.Visible = False
         ' Must run before subCHECK. It sets gintMAXDATE and mintLAST_DD and sizes
         ' gobjYOSAN.mudtHIWARI, and the later code uses all three.
-        Call subSTRAT()
+        Call subSTART()
         mrsYOSAN_DAY.Visible = True
 
         Call subCHECK()
@@ -303,7 +303,7 @@ Public Class FrmMT1215b
         Call subFkey_Function()
 
     End Sub
-    Private Sub subSTRAT()
+    Private Sub subSTART()
         Dim intR, intCol, intRow As Integer
         Dim strYMD As String
         Dim intYMD As Integer
@@ -412,7 +412,7 @@ Public Class FrmMT1215b
 
 
             mrsYOSAN_DAY.Visible = False
-            Call subSTRAT()
+            Call subSTART()
             mrsYOSAN_DAY.Visible = True
 
             Exit Sub
@@ -462,7 +462,7 @@ Public Class FrmMT1215b
             txtARARI_Month.Text = 0
         End If
 
-        ' mintLAST_DD is set only in subDATE_Calc (via subSTRAT) and must be nonzero here. Inputs
+        ' mintLAST_DD is set only in subDATE_Calc (via subSTART) and must be nonzero here. Inputs
         ' are limited to 0 or more, so Int drops the fraction.
         decURIDD = Int(CDec(txtURIAGE_Month.Text) / mintLAST_DD)
         decSIIRDD = Int(CDec(txtSIIRE_Month.Text) / mintLAST_DD)
@@ -512,37 +512,36 @@ Public Class FrmMT1215b
         fnc端数Add = decSum - (decDD * mintLAST_DD) + decDD
     End Function
 
-    Private Sub mrsYOSAN_LeaveCell(sender As Object, e As MLeaveCellEventArgs) Handles mrsYOSAN_DAY.LeaveCell
+    Private Sub mrsYOSAN_DAY_LeaveCell(sender As Object, e As MLeaveCellEventArgs) Handles mrsYOSAN_DAY.LeaveCell
         Call subCalcu()
 
     End Sub
 
     Private Sub subCalcu()
         Dim intR As Integer
-        ' The totals are Integer despite their names, and each cell is rounded by CInt before it
-        ' is added.
-        Dim dblU_SUM As Integer = 0
-        Dim dblS_SUM As Integer = 0
-        Dim dblA_SUM As Integer = 0
-        Dim dblZ_SUM As Integer = 0
+        ' Each cell is rounded by CInt before it is added.
+        Dim intU_SUM As Integer = 0
+        Dim intS_SUM As Integer = 0
+        Dim intA_SUM As Integer = 0
+        Dim intZ_SUM As Integer = 0
 
 
         ' Only the first mintLAST_DD rows count toward the monthly totals.
         For intR = 0 To mintLAST_DD - 1
-            dblU_SUM += CInt(mrsYOSAN_DAY(intR, "URIAGE").Value)
-            dblS_SUM += CInt(mrsYOSAN_DAY(intR, "SIIRE").Value)
-            dblA_SUM += CInt(mrsYOSAN_DAY(intR, "ARARI").Value)
-            dblZ_SUM += CInt(mrsYOSAN_DAY(intR, "ZAIKO").Value)
+            intU_SUM += CInt(mrsYOSAN_DAY(intR, "URIAGE").Value)
+            intS_SUM += CInt(mrsYOSAN_DAY(intR, "SIIRE").Value)
+            intA_SUM += CInt(mrsYOSAN_DAY(intR, "ARARI").Value)
+            intZ_SUM += CInt(mrsYOSAN_DAY(intR, "ZAIKO").Value)
 
 
         Next
 
         ' With only # placeholders, a total of zero formats as an empty string. btn自動 and
         ' subGoFormA read an empty box as 0.
-        txtURIAGE_Month.Text = Format(dblU_SUM, "#,###,###")
-        txtSIIRE_Month.Text = Format(dblS_SUM, "#,###,###")
-        txtARARI_Month.Text = Format(dblA_SUM, "#,###,###")
-        txtZAIKO_Month.Text = Format(dblZ_SUM, "#,###,###")
+        txtURIAGE_Month.Text = Format(intU_SUM, "#,###,###")
+        txtSIIRE_Month.Text = Format(intS_SUM, "#,###,###")
+        txtARARI_Month.Text = Format(intA_SUM, "#,###,###")
+        txtZAIKO_Month.Text = Format(intZ_SUM, "#,###,###")
 
     End Sub
 

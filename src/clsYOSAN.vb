@@ -93,12 +93,12 @@ Namespace clsYOSAN
         '----------------------------------------------------------------
         '機能    : コードの期間内の件数 (0 なし 1 月予算 2 以上 日割)
         '----------------------------------------------------------------
-        Public Function fncYOSAN_CONUT(ByVal lngCD As Long) As Long
+        Public Function fncYOSAN_COUNT(ByVal lngCD As Long) As Long
             Return fncScalar("SELECT COUNT(*)" & mstrKEY & " AND CD = @p5", lngCD)
         End Function
 
         Public Function fnc予算日割_COUNT(ByVal lngCD As Long) As Long
-            Return fncYOSAN_CONUT(lngCD)
+            Return fncYOSAN_COUNT(lngCD)
         End Function
 
         '----------------------------------------------------------------

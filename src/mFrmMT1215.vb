@@ -318,15 +318,15 @@ Public Class mFrmMT1215
 
         ' The definition file is read as Shift_JIS, from gstrAPL_PATH followed by the relative
         ' path in mstr画面定義_File.
-        Dim [ＩN] As New System.IO.StreamReader(mstrXml画面定義_File, Shift_JIS)
+        Dim srd画面定義 As New System.IO.StreamReader(mstrXml画面定義_File, Shift_JIS)
         Try
-            mXml画面定義 = CType(serializer.Deserialize([ＩN]), XmlData)
-            [ＩN].Close()
+            mXml画面定義 = CType(serializer.Deserialize(srd画面定義), XmlData)
+            srd画面定義.Close()
             subXml_to_項目Data()
             sub画面項目セット処理()
         Catch ex As Exception
             MsgBox("Xmlファイルは読めません")
-            [ＩN].Close()
+            srd画面定義.Close()
         End Try
 
     End Sub
@@ -718,7 +718,7 @@ Public Class mFrmMT1215
                 .mlngInCond2_From = 1
                 .mlngInCond2_To = 3
 
-                Call suSet_YMD()
+                Call subSet_YMD()
                 .mlngInCond3_From = gintDate_F
                 .mlngInCond3_To = gintDate_T
                 .mintInMode = 0
@@ -740,7 +740,7 @@ Public Class mFrmMT1215
 
     End Sub
 
-    Public Sub suSet_YMD()
+    Public Sub subSet_YMD()
         ' Digits 1-4 of gintSTART_Date are the year, e.g. 20240401 gives 2024. subGetDate receives
         ' it but does not use it.
         Dim intYEAR As Integer = Mid(CStr(gintSTART_Date), 1, 4)
@@ -944,7 +944,7 @@ Public Class mFrmMT1215
         mblnERR_On = True 'ｴﾗｰあり
 
         If txtYYYYMM.Text = "" Then
-            Call suSet_YMD()
+            Call subSet_YMD()
         End If
 
         If mblnChk_Cancel = True Or txtYYYYMM.NnsErrValue = True Then
@@ -1651,7 +1651,7 @@ Public Class mFrmMT1215
             .Refresh()
         End With
 
-        subUriake_buyer()
+        subUriage_buyer()
 
         With CntFP
             .mcntFPintPbar(1) = 7
@@ -1673,7 +1673,7 @@ Public Class mFrmMT1215
 
     End Sub
 
-    Private Sub subUriake_buyer()
+    Private Sub subUriage_buyer()
 
         Dim frmURIAGE As Frm集計明細.mFrm集計明細 = gFrm集計明細
         mdecRec_Cnt_U = 0
@@ -1833,7 +1833,7 @@ Public Class mFrmMT1215
             .Refresh()
         End With
 
-        subUriake_Tenpo()
+        subUriage_Tenpo()
 
         With CntFP
             .mcntFPintPbar(1) = 7
@@ -1854,7 +1854,7 @@ Public Class mFrmMT1215
         subZaiko_Tenpo()
     End Sub
 
-    Private Sub subUriake_Tenpo()
+    Private Sub subUriage_Tenpo()
 
         Dim frmURIAGE As Frm集計明細.mFrm集計明細 = gFrm集計明細
         mdecRec_Cnt_U = 0
@@ -2129,7 +2129,7 @@ Public Class mFrmMT1215
             .Refresh()
         End With
 
-        subUriake()
+        subUriage()
 
         With CntFP
             .mcntFPintPbar(1) = 7
@@ -2151,7 +2151,7 @@ Public Class mFrmMT1215
 
     End Function
 
-    Private Sub subUriake()
+    Private Sub subUriage()
 
         Dim frmURIAGE As Frm集計明細.mFrm集計明細 = gFrm集計明細
         mdecRec_Cnt_U = 0
@@ -2323,7 +2323,7 @@ Public Class mFrmMT1215
             .Refresh()
         End With
 
-        subUriake_S()
+        subUriage_S()
 
         With CntFP
             .mcntFPintPbar(1) = 7
@@ -2346,7 +2346,7 @@ Public Class mFrmMT1215
     End Function
 
 
-    Private Sub subUriake_S()
+    Private Sub subUriage_S()
 
         Dim frmURIAGE As Frm集計明細.mFrm集計明細 = gFrm集計明細
         mdecRec_Cnt_U = 0
@@ -2509,7 +2509,7 @@ Public Class mFrmMT1215
             .Refresh()
         End With
 
-        subUriake_t()
+        subUriage_t()
 
         With CntFP
             .mcntFPintPbar(1) = 7
@@ -2530,7 +2530,7 @@ Public Class mFrmMT1215
 
     End Function
 
-    Private Sub subUriake_t()
+    Private Sub subUriage_t()
 
         Dim frmTAN_URI As Frm集計明細.mFrm集計明細 = gFrm集計明細
         mdecRec_Cnt_U = 0
@@ -2689,8 +2689,8 @@ Public Class mFrmMT1215
 
 #Region "NM グロバール変数へ"
 
-    Private Sub subGetNM(ByVal gintKUBN As Integer)
-        Select Case gintKUBN
+    Private Sub subGetNM(ByVal intKUBN As Integer)
+        Select Case intKUBN
 
             Case 1          '部門
                 Call subGetBUMON_NM()
@@ -2888,7 +2888,7 @@ Public Class mFrmMT1215
 #Region "変更前処理"
     Private Function fnc変更前CHK() As Boolean
         Dim cd As Long
-        Dim lng_CONUT As Long
+        Dim lng_COUNT As Long
         Dim intI As Integer
         Dim result As DialogResult
 
@@ -2905,10 +2905,10 @@ Public Class mFrmMT1215
                 ' Stored records for this code in the month: 0 means insert, 1 means update, more
                 ' than 1 means a daily split exists. For a split, Yes rewrites the code as new and
                 ' No leaves it out of the run.
-                lng_CONUT = gobjYOSAN.fncYOSAN_CONUT(cd)
-                If lng_CONUT = 0 Then
+                lng_COUNT = gobjYOSAN.fncYOSAN_COUNT(cd)
+                If lng_COUNT = 0 Then
                     gobjYOSAN.mudtYOSAN(intI).mblnNewFlag = True
-                ElseIf 1 = lng_CONUT Then
+                ElseIf 1 = lng_COUNT Then
                     gobjYOSAN.mudtYOSAN(intI).mblnUpdFlag = True
                 Else
                     result = CType(MsgBox("既に日割り予算があります。" & vbNewLine & vbNewLine & _
