@@ -52,10 +52,6 @@ Public Class mFrmMT1215
 
     '   <<< 共通変数 >>>
     Private mintBoxNo As Integer
-    Private mintLAST_DD As Integer
-    Private mintMAXCD As Integer
-    Private mintOUTCD As Integer
-    Private mstrOUTNM As String
 
     ''' <summary>
     ''' One row's code and amounts as loaded, kept for the change comparison in subStoc_Chk.
@@ -69,7 +65,6 @@ Public Class mFrmMT1215
         Dim mdecARITU As Decimal
     End Structure
     Private mint処理区分Stock As Integer
-    Private mcnt As Integer = 0
 
     ''' <summary>
     ''' One screen item as read from the XML: label text, tag, row, left positions, tab index and
@@ -244,7 +239,7 @@ Public Class mFrmMT1215
         ' The panel's current enable flags become the working set that subFkey_Function pushes
         ' back to the panel.
         Fkey = CntFP.mcntFPintF_FUNC
-        CntFP.cntsubFP_Disp((1))
+        CntFP.cntsubFP_Disp(1)
 
         '初期表示
         '----
@@ -294,7 +289,7 @@ Public Class mFrmMT1215
 #Region "◇◆◇◆◇◆◇◆◇◆◇◆◇◆  Ｆキー設定  ◇◆◇◆◇◆◇◆◇◆◇◆◇◆"
     Private Sub subFkey_Function()
         CntFP.mcntFPintF_FUNC = Fkey
-        CntFP.cntsubFP_Disp((1))
+        CntFP.cntsubFP_Disp(1)
     End Sub
 #End Region
 
@@ -385,7 +380,6 @@ Public Class mFrmMT1215
     ''' replaces the tab order and tags set in the designer.
     ''' </summary>
     Private Sub sub画面項目セット処理()
-        Dim intWork As Integer = 0
         Dim intI As Integer
 
 
@@ -419,8 +413,7 @@ Public Class mFrmMT1215
         With lblKUBN
             .Visible = True
             .Text = mudt項目Data(intI).mstrName
-            ' intWork stays 0, so the label row is exactly mintLine.
-            .Top = mudt項目Data(intI).mintLine + intWork
+            .Top = mudt項目Data(intI).mintLine
             .Left = mudt項目Data(intI).mintPos1
             .Width = 107
             .Height = 22
@@ -431,7 +424,7 @@ Public Class mFrmMT1215
         With lblYYYYMM
             .Visible = True
             .Text = mudt項目Data(intI).mstrName
-            .Top = mudt項目Data(intI).mintLine + intWork
+            .Top = mudt項目Data(intI).mintLine
             .Left = mudt項目Data(intI).mintPos1
             .Width = 107
             .Height = 22
@@ -523,23 +516,21 @@ Public Class mFrmMT1215
 
 #Region "◇◆◇◆◇◆◇◆◇◆◇◆◇◆  確定キー押下  ◇◆◇◆◇◆◇◆◇◆◇◆◇◆"
     Private Sub Frm_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
-        Dim strItem As String
         Dim intI As Integer
 
 
         ' The panel shows its second page while Shift is held. The key-up below returns it to the
         ' first page.
         If e.KeyCode = Keys.ShiftKey Then
-            CntFP.cntsubFP_Disp((2))
+            CntFP.cntsubFP_Disp(2)
         ElseIf e.KeyCode >= Keys.F1 And e.KeyCode <= Keys.F24 Then
             ' F1-F24 become function numbers 1-24. The panel raises cntFkey_Down with that number.
-            CntFP.cntFkey_Down_Chk((e.KeyCode - Keys.F1 + 1))
+            CntFP.cntFkey_Down_Chk(e.KeyCode - Keys.F1 + 1)
 
         ElseIf e.KeyCode = Keys.Home Then
 
             ' The active control's Tag is used as the item index, so it must convert to 0-4.
             intI = Me.ActiveControl.Tag
-            strItem = Nothing
             If mudt項目Data(intI).mintHome > 0 Then
                 subHome_Key_Down(intI)
             End If
@@ -548,7 +539,7 @@ Public Class mFrmMT1215
     End Sub
     Private Sub Frm_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyUp
         If e.KeyCode = Keys.ShiftKey Then
-            CntFP.cntsubFP_Disp((1))
+            CntFP.cntsubFP_Disp(1)
         End If
     End Sub
 #End Region
@@ -645,8 +636,6 @@ Public Class mFrmMT1215
             Return
         End If
 
-        e = Nothing
-
     End Sub
 #End Region
 
@@ -729,9 +718,6 @@ Public Class mFrmMT1215
                 .mbln選択 = True
                 .ShowDialog()
                 .mbln選択 = False
-
-                If .mblnOutFlag = True Then
-                End If
             End With
             objYOSAN_Out = Nothing
             mintBoxNo = 3
@@ -846,7 +832,7 @@ Public Class mFrmMT1215
         If intIndex <= 1 Then
             Return
         End If
-        If CType(cntTextBox(intIndex), NnsTextBox.NnsTextBox).Text = "" Then
+        If cntTextBox(intIndex).Text = "" Then
             Exit Sub
         End If
 
@@ -1040,8 +1026,8 @@ Public Class mFrmMT1215
 
         gobjBUMON.sub部門_Clear_All()
         gobjBUMON.mintKaisya = gintIni会社
-        gobjBUMON.mintCD_from = "1"
-        gobjBUMON.mintCD_to = "99999"
+        gobjBUMON.mintCD_from = 1
+        gobjBUMON.mintCD_to = 99999
 
         Call gobjBUMON.fncBUMON_Select(gintMAXCD)
 
@@ -1051,8 +1037,8 @@ Public Class mFrmMT1215
 
         gobjSIIRE.sub_Clear_All()
         gobjSIIRE.mintKAISYA = gintIni会社
-        gobjSIIRE.mintCD_from = "1"
-        gobjSIIRE.mintCD_to = "999999"
+        gobjSIIRE.mintCD_from = 1
+        gobjSIIRE.mintCD_to = 999999
 
         Call gobjSIIRE.fncSIIRE_Select(gintMAXCD)
 
@@ -1062,8 +1048,8 @@ Public Class mFrmMT1215
 
         gobjTANTO.sub_Clear_All()
         gobjTANTO.mintKAISYA = gintIni会社
-        gobjTANTO.mlngCD_from = "1"
-        gobjTANTO.mlngCD_to = "999999999"
+        gobjTANTO.mlngCD_from = 1
+        gobjTANTO.mlngCD_to = 999999999
 
         Call gobjTANTO.fncTANTO_Select(gintMAXCD)
 
@@ -1225,7 +1211,6 @@ Public Class mFrmMT1215
 
         Me.Refresh()
         Dim intI As Integer
-        Dim ix As Integer
 
         ' The grid is hidden while it fills and shown again at the end.
         mrsYOSAN.Visible = False
@@ -1240,7 +1225,6 @@ Public Class mFrmMT1215
         End With
 
         For intI = 0 To gintMAXCD
-            ix = intI
 
             ' With no stored budget the grid starts at 0. The snapshot reads gobjYOSAN.mudtYOSAN,
             ' which was just re-sized and so is 0 as well.
@@ -1259,8 +1243,8 @@ Public Class mFrmMT1215
             End If
 
             ' Order matters: subSTOCK_Set reads the CD cell that subCD_Rec has just written.
-            Call subCD_Rec(ix)
-            Call subYosan_Rec(ix)
+            Call subCD_Rec(intI)
+            Call subYosan_Rec(intI)
             Call subSTOCK_Set(intI)
 
         Next
@@ -1318,33 +1302,26 @@ Public Class mFrmMT1215
 
     Private Sub subCD_Rec(ByVal intRow As Integer)
 
-        Dim ix As Integer = intRow
-
-        Dim intI As Integer
-
         Select Case gintKUBN
             Case 1          '部門
 
                 With gobjBUMON
-                    intI = ix
-                    mrsYOSAN.Item(intRow, "CD").Value = .mudtBUMON(intI).mintCD
-                    mrsYOSAN.Item(intRow, "NM").Value = .mudtBUMON(intI).mstrNM
+                    mrsYOSAN.Item(intRow, "CD").Value = .mudtBUMON(intRow).mintCD
+                    mrsYOSAN.Item(intRow, "NM").Value = .mudtBUMON(intRow).mstrNM
                 End With
 
             Case 2          '仕入
 
                 With gobjSIIRE
-                    intI = ix
-                    mrsYOSAN.Item(intRow, "CD").Value = .mudtSIIRE(intI).mintCD
-                    mrsYOSAN.Item(intRow, "NM").Value = .mudtSIIRE(intI).mstrNM
+                    mrsYOSAN.Item(intRow, "CD").Value = .mudtSIIRE(intRow).mintCD
+                    mrsYOSAN.Item(intRow, "NM").Value = .mudtSIIRE(intRow).mstrNM
                 End With
 
 
             Case 3          '本部担当者
                 With gobjTANTO
-                    intI = ix
-                    mrsYOSAN.Item(intRow, "CD").Value = .mudtTANTO(intI).mlngCD
-                    mrsYOSAN.Item(intRow, "NM").Value = .mudtTANTO(intI).mstrNM
+                    mrsYOSAN.Item(intRow, "CD").Value = .mudtTANTO(intRow).mlngCD
+                    mrsYOSAN.Item(intRow, "NM").Value = .mudtTANTO(intRow).mstrNM
                 End With
 
             Case 4          '店舗
@@ -1353,29 +1330,25 @@ Public Class mFrmMT1215
 
             Case 5          'バイヤー
                 With gobjTANTO
-                    intI = ix
-                    mrsYOSAN.Item(intRow, "CD").Value = .mudtTANTO(intI).mlngCD
-                    mrsYOSAN.Item(intRow, "NM").Value = .mudtTANTO(intI).mstrNM
+                    mrsYOSAN.Item(intRow, "CD").Value = .mudtTANTO(intRow).mlngCD
+                    mrsYOSAN.Item(intRow, "NM").Value = .mudtTANTO(intRow).mstrNM
                 End With
         End Select
 
     End Sub
 
     Private Sub subSTOCK_Set(ByVal intRow As Integer)
-        Dim intI, intZ As Integer
-        intZ = intRow
-        intI = intZ
-        With mudtStock(intI)
+        With mudtStock(intRow)
             .mlngCD = mrsYOSAN.Item(intRow, "CD").Value
-            .mdecURIAGE = gobjYOSAN.mudtYOSAN(intZ).mdecURIAGE
-            .mdecSIIRE = gobjYOSAN.mudtYOSAN(intZ).mdecSIIRE
-            .mdecARARI = gobjYOSAN.mudtYOSAN(intZ).mdecARARI
-            .mdecZAIKO = gobjYOSAN.mudtYOSAN(intZ).mdecZAIKO
+            .mdecURIAGE = gobjYOSAN.mudtYOSAN(intRow).mdecURIAGE
+            .mdecSIIRE = gobjYOSAN.mudtYOSAN(intRow).mdecSIIRE
+            .mdecARARI = gobjYOSAN.mudtYOSAN(intRow).mdecARARI
+            .mdecZAIKO = gobjYOSAN.mudtYOSAN(intRow).mdecZAIKO
 
         End With
         ' Every row starts unflagged. Only subStoc_Chk, or a No answer in fnc変更前CHK, sets the skip
         ' flag again.
-        gobjYOSAN.mudtYOSAN(intZ).mblnSkipFlag = False
+        gobjYOSAN.mudtYOSAN(intRow).mblnSkipFlag = False
     End Sub
 
     Private Sub subYosan_Rec(ByVal intRow As Integer)
@@ -1402,15 +1375,10 @@ Public Class mFrmMT1215
     Private Sub mrsYOSAN_LeaveCell(sender As Object, e As GrapeCity.Win.ElTabelle.MLeaveCellEventArgs) Handles mrsYOSAN.LeaveCell
         Dim intRow As Integer = mrsYOSAN.ActiveMRowIndex
         Dim strCellKEY As String
-        Dim intIndex As Integer
-        Dim lngCD As Long
         Dim QTZen As Decimal = 0
         Dim QTyso As Decimal = 0
 
         strCellKEY = mrsYOSAN.ActiveCellKey
-
-        intIndex = 0
-        lngCD = 0
 
         mrsYOSAN.KeepHighlighted = False
 
@@ -1418,74 +1386,56 @@ Public Class mFrmMT1215
         If intRow < 0 Then
             Return
         End If
-        intIndex = intRow
-        With gobjYOSAN
-            Select Case strCellKEY
+        Select Case strCellKEY
 
-                Case "CD"
-                    lngCD = mrsYOSAN.Item(intRow, "CD").Value
+            Case "URIAGE_YSO"
+                QTZen = mrsYOSAN.Item(intRow, "URIAGE_ZEN").Value
+                QTyso = mrsYOSAN.Item(intRow, strCellKEY).Value
 
-                Case "URIAGE_YSO"
-                    QTZen = 0
-                    QTyso = 0
+                ' A percent of 0 leaves the budget cell as it was and ends the handler.
+                If QTyso = 0 Then
+                    Exit Sub
+                End If
 
-                    QTZen = mrsYOSAN.Item(intRow, "URIAGE_ZEN").Value
-                    QTyso = mrsYOSAN.Item(intRow, strCellKEY).Value
-
-                    ' A percent of 0 leaves the budget cell as it was and ends the handler.
-                    If QTyso = 0 Then
-                        Exit Sub
-                    End If
-
-                    ' Budget = last year × percent \ 100; integer division drops the remainder.
-                    ' For last year 1,234,567 at 105: 129,629,535 \ 100 = 1,296,295.
-                    ' Convert.ToInt64 first rounds each Decimal to a whole number, with halves
-                    ' going to even, so 104.5 becomes 104.
-                    mrsYOSAN.Item(intRow, "URIAGE").Value = (Convert.ToInt64(QTZen) * Convert.ToInt64(QTyso)) \ 100
+                ' Budget = last year × percent \ 100; integer division drops the remainder.
+                ' For last year 1,234,567 at 105: 129,629,535 \ 100 = 1,296,295.
+                ' Convert.ToInt64 first rounds each Decimal to a whole number, with halves
+                ' going to even, so 104.5 becomes 104.
+                mrsYOSAN.Item(intRow, "URIAGE").Value = (Convert.ToInt64(QTZen) * Convert.ToInt64(QTyso)) \ 100
 
 
-                Case "SIIRE_YSO"
-                    QTZen = 0
-                    QTyso = 0
+            Case "SIIRE_YSO"
+                QTZen = mrsYOSAN.Item(intRow, "SIIRE_ZEN").Value
+                QTyso = mrsYOSAN.Item(intRow, strCellKEY).Value
 
-                    QTZen = mrsYOSAN.Item(intRow, "SIIRE_ZEN").Value
-                    QTyso = mrsYOSAN.Item(intRow, strCellKEY).Value
+                If QTyso = 0 Then
+                    Exit Sub
+                End If
 
-                    If QTyso = 0 Then
-                        Exit Sub
-                    End If
+                mrsYOSAN.Item(intRow, "SIIRE").Value = (Convert.ToInt64(QTZen) * Convert.ToInt64(QTyso)) \ 100
 
-                    mrsYOSAN.Item(intRow, "SIIRE").Value = (Convert.ToInt64(QTZen) * Convert.ToInt64(QTyso)) \ 100
+            Case "ARARI_YSO"
+                QTZen = mrsYOSAN.Item(intRow, "ARARI_ZEN").Value
+                QTyso = mrsYOSAN.Item(intRow, strCellKEY).Value
 
-                Case "ARARI_YSO"
-                    QTZen = 0
-                    QTyso = 0
+                If QTyso = 0 Then
+                    Exit Sub
+                End If
 
-                    QTZen = mrsYOSAN.Item(intRow, "ARARI_ZEN").Value
-                    QTyso = mrsYOSAN.Item(intRow, strCellKEY).Value
+                mrsYOSAN.Item(intRow, "ARARI").Value = (Convert.ToInt64(QTZen) * Convert.ToInt64(QTyso)) \ 100
 
-                    If QTyso = 0 Then
-                        Exit Sub
-                    End If
+            Case "ZAIKO_YSO"
+                QTZen = mrsYOSAN.Item(intRow, "ZAIKO_ZEN").Value
+                QTyso = mrsYOSAN.Item(intRow, strCellKEY).Value
 
-                    mrsYOSAN.Item(intRow, "ARARI").Value = (Convert.ToInt64(QTZen) * Convert.ToInt64(QTyso)) \ 100
-
-                Case "ZAIKO_YSO"
-                    QTZen = 0
-                    QTyso = 0
-
-                    QTZen = mrsYOSAN.Item(intRow, "ZAIKO_ZEN").Value
-                    QTyso = mrsYOSAN.Item(intRow, strCellKEY).Value
-
-                    If QTyso = 0 Then
-                        Exit Sub
-                    End If
+                If QTyso = 0 Then
+                    Exit Sub
+                End If
 
 
-                    mrsYOSAN.Item(intRow, "ZAIKO").Value = (Convert.ToInt64(QTZen) * Convert.ToInt64(QTyso)) \ 100
+                mrsYOSAN.Item(intRow, "ZAIKO").Value = (Convert.ToInt64(QTZen) * Convert.ToInt64(QTyso)) \ 100
 
-            End Select
-        End With
+        End Select
     End Sub
 #End Region
 
@@ -1571,9 +1521,7 @@ Public Class mFrmMT1215
 #Region "内容格納"
 
     Private Sub sub内容格納()
-        Dim intRow As Integer
         Dim intI As Integer
-        Dim intZ As Integer
 
         With CntFP
             .mcntFPstrMsg = "登録処理中です。"
@@ -1596,20 +1544,17 @@ Public Class mFrmMT1215
                 .Refresh()
             End With
 
-            intZ = intI
-            intRow = intI
-
             With gobjYOSAN
-                .mudtYOSAN(intZ).mintTENPO = gintTENPO
-                .mudtYOSAN(intZ).mintKUBN = gintKUBN
-                .mudtYOSAN(intZ).mintYMD = gintYMD
-                .mudtYOSAN(intZ).mlngCD = mrsYOSAN.Item(intRow, "CD").Value
+                .mudtYOSAN(intI).mintTENPO = gintTENPO
+                .mudtYOSAN(intI).mintKUBN = gintKUBN
+                .mudtYOSAN(intI).mintYMD = gintYMD
+                .mudtYOSAN(intI).mlngCD = mrsYOSAN.Item(intI, "CD").Value
                 ' CInt rounds each cell to a whole number (halves to even) and throws above
                 ' 2,147,483,647. Stored amounts are therefore whole numbers within Integer range.
-                .mudtYOSAN(intZ).mdecURIAGE = CInt(mrsYOSAN.Item(intRow, "URIAGE").Value)
-                .mudtYOSAN(intZ).mdecSIIRE = CInt(mrsYOSAN.Item(intRow, "SIIRE").Value)
-                .mudtYOSAN(intZ).mdecARARI = CInt(mrsYOSAN.Item(intRow, "ARARI").Value)
-                .mudtYOSAN(intZ).mdecZAIKO = CInt(mrsYOSAN.Item(intRow, "ZAIKO").Value)
+                .mudtYOSAN(intI).mdecURIAGE = CInt(mrsYOSAN.Item(intI, "URIAGE").Value)
+                .mudtYOSAN(intI).mdecSIIRE = CInt(mrsYOSAN.Item(intI, "SIIRE").Value)
+                .mudtYOSAN(intI).mdecARARI = CInt(mrsYOSAN.Item(intI, "ARARI").Value)
+                .mudtYOSAN(intI).mdecZAIKO = CInt(mrsYOSAN.Item(intI, "ZAIKO").Value)
                 Call subStoc_Chk(intI)
             End With
         Next
@@ -1622,7 +1567,6 @@ Public Class mFrmMT1215
     End Sub
 
     Private Sub subStoc_Chk(ByVal intIndex As Integer)
-        Dim intRet As Integer
         ' A row is flagged to skip when all four amounts equal the snapshot taken when the grid
         ' was filled. This way a change run writes only the rows the user altered, and fnc変更前CHK
         ' tests this flag.
@@ -1632,10 +1576,8 @@ Public Class mFrmMT1215
             gobjYOSAN.mudtYOSAN(intIndex).mdecZAIKO = mudtStock(intIndex).mdecZAIKO Then
 
             gobjYOSAN.mudtYOSAN(intIndex).mblnSkipFlag = True
-            intRet = 0
         Else
             gobjYOSAN.mudtYOSAN(intIndex).mblnSkipFlag = False
-            intRet = 1
         End If
 
     End Sub
@@ -2120,7 +2062,6 @@ Public Class mFrmMT1215
 #Region "◆◇◆◇◆◇◆◇◆◇◆◇◆◇◆◇◆◇◆◇◆◇◆◇◆◇◆◇◆◇◆ 予算処理  ◆◇◆◇◆◇◆◇◆◇◆◇◆◇◆◇◆◇◆◇◆◇◆◇◆◇◆◇◆"
 #Region "部門"
     Private Function subBumon_Yosan() As Boolean
-        Dim bln As Boolean
 
         With CntFP
             .mcntFPintPbar(1) = 6
@@ -2314,8 +2255,6 @@ Public Class mFrmMT1215
 
     Private Function subSIIRE_Yosan() As Boolean
 
-        Dim bln As Boolean
-
         With CntFP
             .mcntFPintPbar(1) = 6
             .cntsubFP_Disp(6)
@@ -2499,8 +2438,6 @@ Public Class mFrmMT1215
 #Region " 担当者"
 
     Private Function subTANTO_Yosan() As Boolean
-
-        Dim bln As Boolean
 
         With CntFP
             .mcntFPintPbar(1) = 6
@@ -2703,13 +2640,8 @@ Public Class mFrmMT1215
     End Sub
 
     Private Sub subGetBUMON_NM()
-        Dim strSQL As String
-        Dim GetColumn(0) As System.Data.DataColumn
-
-        strSQL = ""
-
         'サマリーデータセット用エリア確保
-        GetColumn = New System.Data.DataColumn(0) {}
+        Dim GetColumn(0) As System.Data.DataColumn
 
         If gdtbBUMON.Columns.Count = 0 Then
 
@@ -2730,13 +2662,8 @@ Public Class mFrmMT1215
 
     End Sub
     Private Sub subGetSIIRE_NM()
-        Dim strSQL As String
-        Dim GetColumn(0) As System.Data.DataColumn
-
-        strSQL = ""
-
         'サマリーデータセット用エリア確保
-        GetColumn = New System.Data.DataColumn(0) {}
+        Dim GetColumn(0) As System.Data.DataColumn
 
         If gdtbSIIRE.Columns.Count = 0 Then
 
@@ -2756,13 +2683,8 @@ Public Class mFrmMT1215
     End Sub
 
     Private Sub subGetTANTO_NM()
-        Dim strSQL As String
-        Dim GetColumn(0) As System.Data.DataColumn
-
-        strSQL = ""
-
         'サマリーデータセット用エリア確保
-        GetColumn = New System.Data.DataColumn(0) {}
+        Dim GetColumn(0) As System.Data.DataColumn
 
         If gdtbTANTO.Columns.Count = 0 Then
 
@@ -3028,8 +2950,6 @@ Public Class mFrmMT1215
         gobjSYSTM.mudtSYSTM(0).mintKAISYA = gintIni会社
 
         gobjSYSTM.fncシステム_get()
-
-        intShimebi = gobjSYSTM.mudtSYSTM(0).mintSIME
 
         ' Precondition: the box is not empty. After the slash is removed, "2024/04" becomes
         ' 202404, and CInt of an empty string throws.
