@@ -304,40 +304,36 @@ Public Class FrmMT1215b
 
     End Sub
     Private Sub subSTART()
-        Dim intR, intCol, intRow As Integer
+        Dim intR As Integer
         Dim strYMD As String
         Dim intYMD As Integer
-        Dim intCD As Integer
 
 
         '-------------------------------------------
         Call subDATE_Calc(intYMD)
 
         Call subYOUBI_Calc(gobjYOSAN.mstrYOUBI)
-        intCD = glngCD
 
 
         mrsYOSAN_DAY.AllowUserToAddMRows = True
 
         For intR = 0 To gintMAXDATE - 1
-            intRow = intR
             strYMD = Format(gobjYOSAN.mudtHIWARI(intR).mintYMD, "####/##/##")
 
-            mrsYOSAN_DAY.Item(intRow, "YMD").Value = Mid(strYMD, 6, 5)
-            mrsYOSAN_DAY.Item(intRow, "YOUBI").Value = gobjYOSAN.mudtHIWARI(intR).mstrYOUBI
-            mrsYOSAN_DAY.Item(intRow, "URIAGE").Value = ""
-            mrsYOSAN_DAY.Item(intRow, "SIIRE").Value = ""
-            mrsYOSAN_DAY.Item(intRow, "ARARI").Value = ""
-            mrsYOSAN_DAY.Item(intRow, "ZAIKO").Value = ""
+            mrsYOSAN_DAY.Item(intR, "YMD").Value = Mid(strYMD, 6, 5)
+            mrsYOSAN_DAY.Item(intR, "YOUBI").Value = gobjYOSAN.mudtHIWARI(intR).mstrYOUBI
+            mrsYOSAN_DAY.Item(intR, "URIAGE").Value = ""
+            mrsYOSAN_DAY.Item(intR, "SIIRE").Value = ""
+            mrsYOSAN_DAY.Item(intR, "ARARI").Value = ""
+            mrsYOSAN_DAY.Item(intR, "ZAIKO").Value = ""
 
-            Call subYOUBI_Color(intRow)
+            Call subYOUBI_Color(intR)
         Next
 
     End Sub
     Private Sub subCHECK()
         Dim intGetCount As Integer
         Dim intYYYYMM As Integer
-        Dim intCD As Integer
 
         Dim blnRet As Boolean
         'データ存在する。Or　データ存在しない。
@@ -356,8 +352,6 @@ Public Class FrmMT1215b
 
         gobjYOSAN.mintDate_F = gintDate_F
         gobjYOSAN.mintDate_T = gintDate_T
-
-        intCD = glngCD
 
         intGetCount = gobjYOSAN.fnc予算日割_COUNT(glngCD)
 
@@ -480,17 +474,15 @@ Public Class FrmMT1215b
         ' Stock is not spread; the whole monthly stock figure goes into the first day only.
         mrsYOSAN_DAY(intR, "ZAIKO").Value = txtZAIKO_Month.Text
 
-        Dim intR2 As Integer
 
         For intR = 1 To mintLAST_DD - 1
 
-            intR2 = intR
             ' sub内容格納 overwrites these array fields from the grid before saving, so the grid cells
             ' are what gets stored.
             With gobjYOSAN
-                .mudtHIWARI(intR2).mdecURIAGE = decARARDD
-                .mudtHIWARI(intR2).mdecSIIRE = decSIIRDD
-                .mudtHIWARI(intR2).mdecARARI = decARARDD
+                .mudtHIWARI(intR).mdecURIAGE = decARARDD
+                .mudtHIWARI(intR).mdecSIIRE = decSIIRDD
+                .mudtHIWARI(intR).mdecARARI = decARARDD
                 mrsYOSAN_DAY(intR, "URIAGE").Value = decURIDD
                 mrsYOSAN_DAY(intR, "SIIRE").Value = decSIIRDD
                 mrsYOSAN_DAY(intR, "ARARI").Value = decARARDD
@@ -552,35 +544,13 @@ Public Class FrmMT1215b
     ''' </summary>
     Private Sub sub予算内容表示(ByVal blnRet As Boolean)
         Dim intR As Integer
-        Dim intR2 As Integer
         Dim strYMD As String
-        Dim intROW_START As Integer
-        Dim intCOL_START As Integer
-        Dim intCD As Integer
-
-
-        '=ADD START 20220215
-        Dim objYOSAN As clsYOSAN.mclsYOSAN
-        '=ADD START 20220215
-        Dim intGetCount As Integer
-        Dim intLOOP_COUNT As Integer
-
-        Dim blnRet_ As Boolean
-
-
-        blnRet_ = True
-
-        intROW_START = 1
-        intCOL_START = 2
-        intCOL_START = 3
 
         mrsYOSAN_DAY.AllowUserToAddMRows = True
 
         Me.Refresh()
         mrsYOSAN_DAY.Visible = False
 
-
-        intCD = glngCD
 
         ' CInt rounds the Decimal totals to the nearest whole number, with halves going to the
         ' even number.
@@ -592,8 +562,7 @@ Public Class FrmMT1215b
 
         If blnRet = False Then
             For intR = 0 To UBound(gobjYOSAN.mudtHIWARI)
-                intR2 = intR
-                strYMD = Format(gobjYOSAN.mudtHIWARI(intR2).mintYMD, "####/##/##")
+                strYMD = Format(gobjYOSAN.mudtHIWARI(intR).mintYMD, "####/##/##")
 
                 ' A zero date formats as "//", which is empty once the slashes are removed, so the
                 ' first entry without a date ends the loop.
@@ -602,37 +571,35 @@ Public Class FrmMT1215b
                 End If
 
                 ' Keeps characters 6 to 10 of "yyyy/MM/dd", which is "MM/dd".
-                mrsYOSAN_DAY.Item(intR2, "YMD").Value = Mid(strYMD, 6, 5)
-                mrsYOSAN_DAY.Item(intR2, "YOUBI").Value = gobjYOSAN.mudtHIWARI(intR).mstrYOUBI
-                mrsYOSAN_DAY.Item(intR2, "URIAGE").Value = ""
-                mrsYOSAN_DAY.Item(intR2, "SIIRE").Value = ""
-                mrsYOSAN_DAY.Item(intR2, "ARARI").Value = ""
-                mrsYOSAN_DAY.Item(intR2, "ZAIKO").Value = ""
+                mrsYOSAN_DAY.Item(intR, "YMD").Value = Mid(strYMD, 6, 5)
+                mrsYOSAN_DAY.Item(intR, "YOUBI").Value = gobjYOSAN.mudtHIWARI(intR).mstrYOUBI
+                mrsYOSAN_DAY.Item(intR, "URIAGE").Value = ""
+                mrsYOSAN_DAY.Item(intR, "SIIRE").Value = ""
+                mrsYOSAN_DAY.Item(intR, "ARARI").Value = ""
+                mrsYOSAN_DAY.Item(intR, "ZAIKO").Value = ""
 
-                Call subYOUBI_Color(intR2)
+                Call subYOUBI_Color(intR)
 
             Next
 
-        ElseIf blnRet = blnRet_ Then
+        Else
 
             For intR = 0 To UBound(gobjYOSAN.mudtHIWARI)
-                intR2 = intR
 
-                objYOSAN = gobjYOSAN
-                strYMD = Format(gobjYOSAN.mudtHIWARI(intR2).mintYMD, "####/##/##")
+                strYMD = Format(gobjYOSAN.mudtHIWARI(intR).mintYMD, "####/##/##")
 
                 If Replace(strYMD, "/", "") = "" Then
                     Exit For
                 End If
 
-                mrsYOSAN_DAY.Item(intR2, "YMD").Value = Mid(strYMD, 6, 5)
-                mrsYOSAN_DAY.Item(intR2, "YOUBI").Value = objYOSAN.mudtHIWARI(intR).mstrYOUBI
-                mrsYOSAN_DAY.Item(intR2, "URIAGE").Value = objYOSAN.mudtHIWARI(intR).mdecURIAGE
-                mrsYOSAN_DAY.Item(intR2, "SIIRE").Value = objYOSAN.mudtHIWARI(intR).mdecSIIRE
-                mrsYOSAN_DAY.Item(intR2, "ARARI").Value = objYOSAN.mudtHIWARI(intR).mdecARARI
-                mrsYOSAN_DAY.Item(intR2, "ZAIKO").Value = objYOSAN.mudtHIWARI(intR).mdecZAIKO
+                mrsYOSAN_DAY.Item(intR, "YMD").Value = Mid(strYMD, 6, 5)
+                mrsYOSAN_DAY.Item(intR, "YOUBI").Value = gobjYOSAN.mudtHIWARI(intR).mstrYOUBI
+                mrsYOSAN_DAY.Item(intR, "URIAGE").Value = gobjYOSAN.mudtHIWARI(intR).mdecURIAGE
+                mrsYOSAN_DAY.Item(intR, "SIIRE").Value = gobjYOSAN.mudtHIWARI(intR).mdecSIIRE
+                mrsYOSAN_DAY.Item(intR, "ARARI").Value = gobjYOSAN.mudtHIWARI(intR).mdecARARI
+                mrsYOSAN_DAY.Item(intR, "ZAIKO").Value = gobjYOSAN.mudtHIWARI(intR).mdecZAIKO
 
-                Call subYOUBI_Color(intR2)
+                Call subYOUBI_Color(intR)
 
             Next
 
@@ -656,10 +623,7 @@ Public Class FrmMT1215b
         Dim strYMD As String
         Dim intR As Integer
         Dim Date_F As Date
-        Dim Date_T As Date
         Dim Date_X As Date
-
-        intR = 0
 
         gobjYOSAN.mintKAISYA = gintIni会社
         gobjYOSAN.mintTENPO = txtTENPO.Text
@@ -672,7 +636,6 @@ Public Class FrmMT1215b
         ReDim gobjYOSAN.mudtHIWARI(gintMAXDATE)
 
         Date_F = CDate(Format(gintDate_F, "0000/00/00"))
-        Date_T = CDate(Format(gintDate_T, "0000/00/00"))
 
         For intR = 0 To gintMAXDATE - 1
             ' Each row's date is the start date plus the row index.
@@ -691,7 +654,6 @@ Public Class FrmMT1215b
         Dim intSTARTNO As Integer
         Dim intNO As Integer
         Dim intR As Integer
-        Dim intCD As Integer
 
         strYOUBI_Day(0) = "日"
         strYOUBI_Day(1) = "月"
@@ -712,7 +674,6 @@ Public Class FrmMT1215b
         End Select
         '-----------------------
         gobjYOSAN.mintYYYYMM = gintYYYYMM
-        intCD = gobjYOSAN.mlngCD
         For intR = 0 To gintMAXDATE - 1
             ' Day offsets wrap every 7 days. Example: a month starting on 水 (3) gives row 5 (3 +
             ' 5) Mod 7 = 1, which is 月. If strYOUBI matches no entry, intSTARTNO stays 0 and the
@@ -782,21 +743,18 @@ Public Class FrmMT1215b
     End Sub
     Private Sub sub内容格納()
         Dim intR As Integer
-        Dim intR2 As Integer
 
         ' Copies the first gintMAXDATE grid rows into gobjYOSAN.mudtHIWARI, tagged with the
         ' current store, kind and code.
         For intR = 0 To gintMAXDATE - 1
             With gobjYOSAN
-                intR2 = intR
-                .mudtHIWARI(intR2).mintTENPO = gintTENPO
-                .mudtHIWARI(intR2).mintKUBN = gintKUBN
-                .mudtHIWARI(intR2).mlngCD = glngCD
-                .mudtHIWARI(intR2).mdecURIAGE = CInt(mrsYOSAN_DAY(intR, "URIAGE").Value)
-                .mudtHIWARI(intR2).mdecSIIRE = CInt(mrsYOSAN_DAY(intR, "SIIRE").Value)
-                .mudtHIWARI(intR2).mdecARARI = CInt(mrsYOSAN_DAY(intR, "ARARI").Value)
-                .mudtHIWARI(intR2).mdecZAIKO = CInt(mrsYOSAN_DAY(intR, "ZAIKO").Value)
-                .mudtHIWARI(intR2).mdecARARI = CInt(mrsYOSAN_DAY(intR, "ARARI").Value)
+                .mudtHIWARI(intR).mintTENPO = gintTENPO
+                .mudtHIWARI(intR).mintKUBN = gintKUBN
+                .mudtHIWARI(intR).mlngCD = glngCD
+                .mudtHIWARI(intR).mdecURIAGE = CInt(mrsYOSAN_DAY(intR, "URIAGE").Value)
+                .mudtHIWARI(intR).mdecSIIRE = CInt(mrsYOSAN_DAY(intR, "SIIRE").Value)
+                .mudtHIWARI(intR).mdecARARI = CInt(mrsYOSAN_DAY(intR, "ARARI").Value)
+                .mudtHIWARI(intR).mdecZAIKO = CInt(mrsYOSAN_DAY(intR, "ZAIKO").Value)
             End With
         Next
 
@@ -806,10 +764,6 @@ Public Class FrmMT1215b
     ''' </summary>
     Private Sub subGoFormA()
 
-
-        If txtURIAGE_Month.Text = "" Then
-            mintURIAGE_Month = 0
-        End If
 
         If txtURIAGE_Month.Text = "" Then
             mintURIAGE_Month = 0
@@ -882,7 +836,6 @@ Public Class FrmMT1215b
 
 
     Private Function fnc登録処理() As Boolean
-        Dim blnRTN As Boolean
 
         gobjYOSAN.mlngTANTO = glngIni担当者
         gobjYOSAN.mintYYYYMM = mintYYYYMM
@@ -897,9 +850,7 @@ Public Class FrmMT1215b
             .mudtHIWARI(0).mintTNMTNO = gintIni端末
             .mudtHIWARI(0).mstrPGMID = gstrPGMID
         End With
-        blnRTN = gobjYOSAN.fncCreateTransa(1, "")
-
-        Return blnRTN
+        Return gobjYOSAN.fncCreateTransa(1, "")
 
     End Function
 
