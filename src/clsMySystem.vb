@@ -1,5 +1,3 @@
-Imports System.Data.OracleClient
-
 ''' <summary>
 ''' Builds the SQL text for stock queries by store and department range, and runs it through the
 ''' connection, command and transaction held by the base class.
@@ -146,7 +144,6 @@ Public Class clsMySystem
         mtrnOracle = mcnnMate.BeginTransaction
 
         Try
-            strSQL = ""
             strSQL = fcFind_SITZM
             fncZAIKO_Write_Exec(strSQL, intRetYOSAN)
 
@@ -154,7 +151,6 @@ Public Class clsMySystem
             For i = 0 To UBound(mudtYOSAN) - 1
                 Select Case 処理
                 Case 1          '新規登録
-                    strSQL = ""
                     strSQL = fcFind_SITZM
                     fncZAIKO_Write_Exec(strSQL, intRetYOSAN)
                 Case 2          '一括更新登録
