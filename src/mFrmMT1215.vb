@@ -2017,7 +2017,6 @@ Public Class mFrmMT1215
     End Sub
 
     Private Sub subLastYear_2()
-        Dim intIndex As Integer        'gDBTable.rows(ｲﾝﾃﾞｯｸｽ).item(番号―1)
         Dim intZ As Integer
 
         Dim URIAGE As Integer
@@ -2030,7 +2029,6 @@ Public Class mFrmMT1215
         ' budget has.
         If gDBTable1.Rows.Count = 1 Then
             With gDBTable1.Rows(0)
-                intIndex = .Item(0)
                 URI_ARARI = .Item("URIALL_DKEI") 'uriage
                 URIAGE = .Item("URIALL_URKEI")
                 mrsYOSAN.Item(intZ, "URIAGE_ZEN").Value = URIAGE
@@ -2041,7 +2039,6 @@ Public Class mFrmMT1215
 
         If gDBTable2.Rows.Count = 1 Then
             With gDBTable2.Rows(0)
-                intIndex = .Item(0)
                 SIIRE = .Item("SIRALL_DKEI") 'siire 原価算入額
                 mrsYOSAN.Item(intZ, "SIIRE_ZEN").Value = SIIRE
             End With
@@ -2049,7 +2046,6 @@ Public Class mFrmMT1215
 
         If gDBTable3.Rows.Count = 1 Then
             With gDBTable3.Rows(0)
-                intIndex = .Item(0)
                 ZAIKO = .Item("TOT1_DKEI")        '在庫
                 mrsYOSAN.Item(intZ, "ZAIKO_ZEN").Value = ZAIKO
 
